@@ -471,7 +471,7 @@ Public Class DBP_NETLIB
 
     Function dt_GetDay() As Integer
         ' Returns the current day.
-        Return Day(Now)
+        Return DateAndTime.Day(Now)
     End Function
 
     Function dt_GetYear() As Integer
