@@ -644,8 +644,6 @@ Public Class DBP_NETLIB
         ' Only one console runs at a time; later calls are ignored while it is open.
         If bConIsRunning = True Then Exit Sub
         con = New frmConsole
-        con.Width = Width
-        con.Height = Height
         FormPos.X = PosX
         FormPos.Y = PosY
         con.Location = FormPos
@@ -657,6 +655,9 @@ Public Class DBP_NETLIB
             con.ControlBox = False
         End If
         con.Show()
+        ' Sized after Show, as the form's auto-scaling on load would change the size.
+        con.Width = Width
+        con.Height = Height
         bConIsRunning = True
     End Sub
 
