@@ -45,6 +45,7 @@ Public Class ExampleTests
             First.StandardInput.Close()
             First.WaitForExit()
         End Using
+        File.Delete(Host)
     End Sub
 
 End Class
