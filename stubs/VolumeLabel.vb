@@ -4,7 +4,6 @@
 Module VolumeLabel
 
     Function Dir(ByVal PathName As String, ByVal Attributes As FileAttribute) As String
-        If (Attributes And FileAttribute.Volume) = 0 Then Return FileSystem.Dir(PathName, Attributes)
         Dim Info As New ProcessStartInfo("findmnt", "-n -o LABEL --target """ & PathName & """")
         Info.UseShellExecute = False
         Info.RedirectStandardOutput = True

@@ -1,7 +1,7 @@
 ' The example, as a user runs it: typed calls, and job 7's second instance.
 Public Class ExampleTests
 
-    Private Shared Function StartExample(Optional ByVal Host As String = "mono") As Process
+    Private Shared Function StartExample(ByVal Host As String) As Process
         Dim Info As New ProcessStartInfo(Host, """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Example.exe") & """")
         Info.UseShellExecute = False
         Info.RedirectStandardInput = True
