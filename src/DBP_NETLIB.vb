@@ -121,12 +121,9 @@ Public Class DBP_NETLIB
 
     Sub fil_SetAttrib(ByVal FileName As String, ByVal Attrib As Integer)
         ' Sets the attribute state of a file.
-        Dim Attrib2 As IO.FileAttributes
-        Attrib2 = New IO.FileAttributes
         ' The integer is taken as FileAttributes bit flags. For example, 3 is ReadOnly plus
         ' Hidden.
-        Attrib2 = Attrib
-        IO.File.SetAttributes(FileName, Attrib2)
+        IO.File.SetAttributes(FileName, Attrib)
     End Sub
 
     Sub fil_CopyFile(ByVal FileName As String, ByVal Destination As String)
@@ -269,7 +266,7 @@ Public Class DBP_NETLIB
         IPHE = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName())
         ' Only the first address the resolver lists is returned. On machines with several adapters
         ' it may not be the wanted one.
-        IPA = IPHE.AddressList.GetValue(0)
+        IPA = IPHE.AddressList(0)
         gen_GetLocalIP = IPA.ToString()
     End Function
 
@@ -280,12 +277,9 @@ Public Class DBP_NETLIB
 
     Function gen_MsgBox(ByVal Title As String, ByVal Message As String, ByVal Style As Integer) As Integer
         ' Displays a message box with optional style setting.
-        Dim MsgStyle As MsgBoxStyle
-        MsgStyle = New MsgBoxStyle
         ' Style is a sum of MsgBoxStyle flags, for example 4 + 32 for Yes/No with a question icon.
         ' The result is a MsgBoxResult such as 6 for Yes.
-        MsgStyle = Style
-        gen_MsgBox = MsgBox(Message, MsgStyle, Title)
+        gen_MsgBox = MsgBox(Message, Style, Title)
     End Function
 
     Function gen_InputBox(ByVal Title As String, ByVal Message As String) As String
@@ -538,13 +532,13 @@ Public Class DBP_NETLIB
         ' Returns the version of DirectX installed on the current machine.
         ' Returns a message if DX is not installed.
         Dim Reg As RegistryKey
-        Reg = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Microsoft\\DirectX")
-        If ((Reg Is Nothing)) Then
+        Reg = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\DirectX")
+        If Reg Is Nothing Then
             ' The result is a sentence, not a version, so callers cannot parse it blindly.
-            Return ("A version of DirectX was not found on this machine.")
+            Return "A version of DirectX was not found on this machine."
         End If
         ' A missing "Version" value returns Nothing.
-        Return CType(Reg.GetValue("Version"), String)
+        Return Reg.GetValue("Version")
     End Function
 
     '
