@@ -311,13 +311,13 @@ Public Class DBP_NETLIB
 
     Function gen_DirDialog() As String
         ' Allows the user to select a folder via a Windows dialog.
-        Dim FileDialog As FolderBrowserDialog
-        FileDialog = New FolderBrowserDialog
-        FileDialog.Description = "Select a folder..."
+        Dim FolderDialog As FolderBrowserDialog
+        FolderDialog = New FolderBrowserDialog
+        FolderDialog.Description = "Select a folder..."
         ' Cancel returns the empty default SelectedPath.
-        FileDialog.ShowDialog()
-        gen_DirDialog = FileDialog.SelectedPath()
-        FileDialog = Nothing
+        FolderDialog.ShowDialog()
+        gen_DirDialog = FolderDialog.SelectedPath()
+        FolderDialog = Nothing
     End Function
 
     Function gen_SaveFileDialog(ByVal InitialDir As String, ByVal FilterStr As String) As String
