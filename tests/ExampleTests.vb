@@ -1,4 +1,4 @@
-' The example, as a user runs it: typed calls, and job 7's second instance.
+' The example, as a user runs it: typed calls, and a second instance that sees the first.
 Public Class ExampleTests
 
     Private Shared Function StartExample(ByVal Host As String) As Process

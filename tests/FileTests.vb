@@ -1,4 +1,4 @@
-' Jobs 1-6 of JOBS.md: INI keys, log lines, text files, attributes, copies and comma-delimited data.
+' INI keys, log lines, text files, attributes, copies and comma-delimited data.
 Public Class FileTests
     Implements IDisposable
 

@@ -1,5 +1,4 @@
-' Jobs 7-9, 12, 13 and 17 of JOBS.md: processes, running a program, host, system facts, volume
-' label and the DirectX version.
+' Processes, running a program, host, system facts, volume label and the DirectX version.
 Public Class SystemTests
 
     Private ReadOnly Library As New DBP_NETLIB.DBP_NETLIB

@@ -1,4 +1,4 @@
-' Jobs 14-16 of JOBS.md: strings, date and time, conversions.
+' Strings, date and time, conversions.
 Public Class TextTests
 
     Private ReadOnly Library As New DBP_NETLIB.DBP_NETLIB

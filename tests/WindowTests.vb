@@ -1,5 +1,5 @@
-' Jobs 10, 11, 18 and 19 of JOBS.md: message and input boxes, file and folder dialogs, the variable
-' watcher and the console, under Xvfb. xunit.runner.json keeps them off parallel threads.
+' Message and input boxes, file and folder dialogs, the variable watcher and the console, under
+' Xvfb. xunit.runner.json keeps them off parallel threads.
 Public Class WindowTests
 
     Private ReadOnly Library As New DBP_NETLIB.DBP_NETLIB
@@ -29,7 +29,7 @@ Public Class WindowTests
     <Fact>
     Sub MessageBoxGivesTheButtonAndInputBoxTheText()
         Answer(Sub(Box) Find(Of Button)(Box, "Yes").PerformClick())
-        Assert.Equal(6, Library.gen_MsgBox("Quit", "Quit the game?", 36))
+        Assert.Equal(Of Integer)(MsgBoxResult.Yes, Library.gen_MsgBox("Quit", "Quit the game?", MsgBoxStyle.YesNo + MsgBoxStyle.Question))
         Answer(Sub(Box)
                    Find(Of TextBox)(Box, Nothing).Text = "Hero"
                    Find(Of Button)(Box, "OK").PerformClick()
